@@ -1,0 +1,3 @@
+Public Class frmStart
+
+End Class
