@@ -1,6 +1,6 @@
 Imports System.Drawing.Point
 
-Module MyDeclarations
+Public Module MyDeclarations
 #Region "Field parameters"
     ''' <summary>
     ''' Places are indexed 0 to FieldWidth and 0 to FieldHeight inclusive, so the field has 13
@@ -11,7 +11,7 @@ Module MyDeclarations
     Public Const FieldWidthHalf As Integer = 6
     Public Const FieldHeight As Integer = 18
     Public Const FieldHeightHalf As Integer = 9
-    Public FieldCenter As System.Drawing.Point
+    Public FieldCenter As New System.Drawing.Point(FieldWidthHalf, FieldHeightHalf)
     Public Const GoalWidth As Integer = 4
     ''' <summary>
     ''' Markings the borders of the field.
@@ -67,7 +67,7 @@ Module MyDeclarations
     ''' One byte per place. A set bit means a link leaves that place toward that neighbour, and all
     ''' bits set (cFull) marks a full place.
     ''' </summary>
-    Public Links(,) As Byte
+    Public Links(FieldWidth, FieldHeight) As Byte
 #End Region
     Enum Goals As Integer
         NoGoal = 0
@@ -97,12 +97,12 @@ Module MyDeclarations
     ''' "PlaceValue" and "PlaceValueStr" assign weights to places.
     ''' </summary>
     ''' <remarks></remarks>
-    Public PlaceValue(,) As Integer
+    Public PlaceValue(FieldWidth, FieldHeight) As Integer
     ''' <summary>
     ''' IsFork converts the first two characters of each entry to an integer, so every entry inside
     ''' the field must start with a number.
     ''' </summary>
-    Public PlaceValueStr(,) As String
+    Public PlaceValueStr(FieldWidth, FieldHeight) As String
 #End Region
 #Region "frmResults"
     ''' <summary>

@@ -29,6 +29,18 @@ Module modMain
 
     Private UpdatesIncludedArray As Collections.ArrayList = Collections.ArrayList.Adapter(UpdatesIncluded.Split(","))
 
+    Public Sub Main()
+        f.Show()
+        SetProgress("Checking for updates...")
+        If GetUpdateLocation() Then
+            WebLocation = UpdateLocation.StartsWith("http://") Or UpdateLocation.StartsWith("https://")
+            Dim NoUpdates As Boolean
+            If ReadUpdatesFile(UpdatesArray, NoUpdates) AndAlso Not NoUpdates Then LoadNewFiles()
+        End If
+        Process.Start(Path.Combine(Application.StartupPath, MainProgram))
+        f.Close()
+    End Sub
+
     Public Function GetUpdateLocation() As Boolean
         Try
             Dim Success As Boolean = False
