@@ -277,9 +277,6 @@ Public Class frmMain
 
 
 
-		btnPCFirst.Hide()
-
-
 	End Sub
 
 
@@ -461,6 +458,7 @@ Public Class frmMain
 		Dim GameOver As Boolean
 
 		SetLine(ActivePlace, NewPos)
+		btnPCFirst.Hide()
 
 		ActivePlace = NewPos
 
