@@ -11,6 +11,7 @@ Public MustInherit Class Game
 
     Protected ReadOnly F As frmMain
     Protected ReadOnly Messages As New List(Of String)
+    Private ReadOnly BorderBits As Integer
     Private WithEvents Closer As New Timer With {.Interval = 20}
 
     Protected Sub New()
@@ -21,7 +22,24 @@ Public MustInherit Class Game
         F.Show()
         Closer.Start()
         Application.DoEvents()
+        BorderBits = Bits()
     End Sub
+
+    Private Function Bits() As Integer
+        For Each B As Byte In Links
+            Do While B > 0
+                Bits += B And 1
+                B >>= 1
+            Loop
+        Next
+    End Function
+
+    ''' <summary>
+    ''' The lines drawn since the start: each is kept at both of its places.
+    ''' </summary>
+    Protected Function Lines() As Integer
+        Return (Bits() - BorderBits) \ 2
+    End Function
 
     Private Sub Closer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Closer.Tick
         For Each Box As Form In Application.OpenForms
@@ -52,8 +70,12 @@ Public MustInherit Class Game
         GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F.pnlField, {New MouseEventArgs(MouseButtons.Left, 1, X, Y, 0)})
     End Sub
 
-    Protected Function Place(ByVal X As Integer, ByVal Y As Integer) As PlaceControl
-        Return CType(FindControl("Place_" & X & "_" & Y, F.pnlField), PlaceControl)
+    Protected Function Place(ByVal P As Point) As PlaceControl
+        Return CType(FindControl("Place_" & P.X & "_" & P.Y, F.pnlField), PlaceControl)
+    End Function
+
+    Protected Function Turn(ByVal Whose As frmMain.Turns) As Boolean
+        Return Pump(Function() F.WhosTurn = Whose AndAlso Not F.tmrMoveBall.Enabled)
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
