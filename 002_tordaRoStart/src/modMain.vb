@@ -321,6 +321,7 @@ Module modMain
     Private Function CopyFile(ByVal FilePath As String, ByRef NewFilePath As String) As Boolean
         Try
             Dim Success As Boolean = False
+            Directory.CreateDirectory(Path.GetDirectoryName(NewFilePath))
             File.Copy(FilePath, NewFilePath, True)
             Success = True
             Return Success
