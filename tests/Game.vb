@@ -24,12 +24,14 @@ Public MustInherit Class Game
     End Sub
 
     Private Function Bits() As Integer
+        Dim Count As Integer
         For Each B As Byte In Links
             Do While B > 0
-                Bits += B And 1
+                Count += B And 1
                 B >>= 1
             Loop
         Next
+        Return Count
     End Function
 
     ''' <summary>

@@ -277,6 +277,8 @@ Public Class frmMain
 
 
 
+
+
 	End Sub
 
 
