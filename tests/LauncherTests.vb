@@ -43,9 +43,10 @@ Public Class LauncherTests
         Assert.Equal("003", File.ReadAllText(Path.Combine(App, "a.txt")))
         Assert.Equal("002", File.ReadAllText(Path.Combine(App, "sub", "b.txt")))
         Assert.False(File.Exists(Path.Combine(App, "x.txt")))
-        Assert.Contains("name=""002""", Recorded())
-        Assert.Contains("name=""003""", Recorded())
-        Assert.DoesNotContain("name=""001""", Recorded())
+        Dim Installed As String = Recorded()
+        Assert.Contains("name=""002""", Installed)
+        Assert.Contains("name=""003""", Installed)
+        Assert.DoesNotContain("name=""001""", Installed)
     End Sub
 
     Private Function Recorded() As String
@@ -68,6 +69,7 @@ Public Class LauncherTests
         Dim Games As Process() = {}
         Dim Limit As Date = Now.AddSeconds(10)
         Do While Games.Length = 0 AndAlso Now < Limit
+            Threading.Thread.Sleep(50)
             Games = Process.GetProcesses().Where(AddressOf IsGame).ToArray
         Loop
         For Each Game As Process In Games
