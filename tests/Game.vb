@@ -11,10 +11,12 @@ Public MustInherit Class Game
     Protected ReadOnly Messages As New List(Of String)
     Private ReadOnly BorderBits As Integer
     Private WithEvents Closer As New Timer With {.Interval = 20}
+    Private Shared ReadOnly StartResValue As Integer(,) = ResValue
 
     Protected Sub New()
-        ' A new process starts with no links and the ball on no place.
+        ' A new process starts with no links, the search's values as declared and the ball on no place.
         Array.Clear(Links, 0, Links.Length)
+        ResValue = CType(StartResValue?.Clone, Integer(,))
         Inner_ActivePlace = Point.Empty
         F = New frmMain
         F.Show()

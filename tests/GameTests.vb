@@ -126,6 +126,7 @@ Public Class GameTests
 
     <Fact>
     Sub DebugMenuViewsAndActions()
+        F.mnuShowCalculatedValues.PerformClick()
         F.mnuShowLinks.PerformClick()
         F.mnuShowPresetValues.PerformClick()
         F.mnuShowBackupField.PerformClick()
@@ -133,7 +134,7 @@ Public Class GameTests
         Assert.True(Turn(frmMain.Turns.PCsTurn))
         Assert.True(Turn(frmMain.Turns.PlayersTurn))
         F.mnuShowCalculatedValues.PerformClick()
-        Assert.Equal(3, Application.OpenForms.OfType(Of frmResults).Count)
+        Assert.Equal(4, Application.OpenForms.OfType(Of frmResults).Count)
         Assert.Single(Application.OpenForms.OfType(Of frmBitmap))
         Assert.Empty(Messages)
 
@@ -144,6 +145,10 @@ Public Class GameTests
         F.mnuFindAvailablePlace.PerformClick()
         Assert.True(Pump(Function() Not F.tmrMoveBall.Enabled))
         Assert.True(F.IsNear(Before, F.ActivePlace) And Before <> F.ActivePlace)
+
+        F.mnuMoveBall.PerformClick()
+        Assert.True(Pump(Function() Not F.tmrMoveBall.Enabled))
+        Assert.Equal(New Point(4, 3), F.ActivePlace)
 
         F.mnuSetLinks.PerformClick()
         Assert.True(Lines() > 200)

@@ -92,7 +92,7 @@ Public Module MyDeclarations
     ''' "ResValue" holds the results of the momentum search.
     ''' </summary>
     ''' <remarks></remarks>
-    Public ResValue(,) As Integer
+    Public ResValue(FieldWidth, FieldHeight) As Integer
     ''' <summary>
     ''' "PlaceValue" and "PlaceValueStr" assign weights to places.
     ''' </summary>

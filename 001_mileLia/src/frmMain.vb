@@ -1195,6 +1195,7 @@ SetValue:
 
 	Private Sub mnuMoveBall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMoveBall.Click
 
+		ToBeActivePlace = New Point(4, 3)
 		MoveBall(New Point(1, 8), New Point(4, 3))
 
 
