@@ -7,6 +7,8 @@ Partial Class frmBitmap
             If Not (components Is Nothing) Then
                 components.Dispose()
             End If
+            If g1 IsNot Nothing Then g1.Dispose()
+            If b1 IsNot Nothing Then b1.Dispose()
         End If
         MyBase.Dispose(disposing)
     End Sub

@@ -17,7 +17,9 @@ Public Class frmBitmap
     Private Sub frmResults_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Width and Height include the border, so this is larger than the client area.
-        b1 = New Bitmap(Me.Width, Me.Height, Me.CreateGraphics)
+        Using g As Graphics = Me.CreateGraphics
+            b1 = New Bitmap(Me.Width, Me.Height, g)
+        End Using
         g1 = Graphics.FromImage(b1)
 
         ' Copied only once at load, so later drawing on the main screen does not appear here.

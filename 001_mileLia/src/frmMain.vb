@@ -57,7 +57,9 @@ Public Class frmMain
         ' the panel size, and ActivePlace needs the places.
         DrawScreen()
 
-        bmp = New Bitmap(pnlField.Width, pnlField.Height, Me.pnlField.CreateGraphics)
+        Using g As Graphics = Me.pnlField.CreateGraphics
+            bmp = New Bitmap(pnlField.Width, pnlField.Height, g)
+        End Using
 
 		gr = Graphics.FromImage(frmMain.bmp)
 
@@ -136,7 +138,9 @@ Public Class frmMain
         Me.gr.DrawEllipse(p, 20 * 12 \ 2 + 3 - 25, 20 * 18 \ 2 + 3 - 25, 50, 50)
 
         p.Dispose()
-		pnlField.CreateGraphics.DrawImage(bmp, 0, 0)
+		Using g As Graphics = pnlField.CreateGraphics
+			g.DrawImage(bmp, 0, 0)
+		End Using
 
     End Sub
 
@@ -309,8 +313,10 @@ Public Class frmMain
 		x2 = P2.X * 20 + 3
 		y2 = P2.Y * 20 + 3
 
-		gr.DrawLine(New Pen(Color.White, 1), x1, y1, x2, y2)
-		pnlField.CreateGraphics.DrawImage(bmp, 0, 0)
+		gr.DrawLine(Pens.White, x1, y1, x2, y2)
+		Using g As Graphics = pnlField.CreateGraphics
+			g.DrawImage(bmp, 0, 0)
+		End Using
 
 	End Sub
 
@@ -800,14 +806,14 @@ SetValue:
 
 	''' <summary>
 	''' Only sets ToBeActivePlace, and the caller animates the ball there. The centre is used unless
-	''' it is full.
+	''' it is full; with no free place left, GameOver is set and a new game has already started.
 	''' </summary>
-	Sub RestartAfterGoal(ByVal GoalWhom As Goals)
+	Sub RestartAfterGoal(ByVal GoalWhom As Goals, ByRef GameOver As Boolean)
 
 		If IsFull(Links, FieldCenter) = False Then
 			ToBeActivePlace = FieldCenter
 		Else
-			ToBeActivePlace = FindPositionAfterGoal(FieldCenter, GoalWhom)
+			ToBeActivePlace = FindPositionAfterGoal(FieldCenter, GoalWhom, GameOver)
 		End If
 	End Sub
 
@@ -816,7 +822,7 @@ SetValue:
     ''' (r=-1) larger Y comes first; after GoalToPlayer smaller Y comes first. Nearer rows come
     ''' first within a side.
     ''' </summary>
-    Private Function FindPositionAfterGoal(ByVal PointIn As Point, ByVal GoalWhom As Goals) As Point
+    Private Function FindPositionAfterGoal(ByVal PointIn As Point, ByVal GoalWhom As Goals, ByRef GameOver As Boolean) As Point
         For N As Integer = -1 To 1 Step 2
             For J As Integer = 0 To 18
                 For I As Integer = 0 To 12
@@ -836,6 +842,7 @@ SetValue:
             Next
         Next
 
+        GameOver = True
         MsgExclamation("Game over. No places to go." & vbCrLf & ScoreText)
 
         StartNewGame()
@@ -1047,7 +1054,9 @@ SetValue:
 
                 tmrDelay.Stop()
 
-                RestartAfterGoal(Goals.GoalToPC)
+                Dim GameOver As Boolean
+                RestartAfterGoal(Goals.GoalToPC, GameOver)
+                If GameOver Then Exit Sub
 
                 MoveBall(ActivePlace, ToBeActivePlace)
 
@@ -1061,7 +1070,9 @@ SetValue:
 
                 tmrDelay.Stop()
 
-                RestartAfterGoal(Goals.GoalToPlayer)
+                Dim GameOver As Boolean
+                RestartAfterGoal(Goals.GoalToPlayer, GameOver)
+                If GameOver Then Exit Sub
 
                 MoveBall(ActivePlace, ToBeActivePlace)
 

@@ -7,6 +7,8 @@ Partial Class frmResults
         If disposing AndAlso components IsNot Nothing Then
             components.Dispose()
         End If
+        If disposing AndAlso g1 IsNot Nothing Then g1.Dispose()
+        If disposing AndAlso b1 IsNot Nothing Then b1.Dispose()
         MyBase.Dispose(disposing)
     End Sub
     Friend WithEvents btnClose As System.Windows.Forms.Button

@@ -8,7 +8,9 @@ Public Class frmResults
         ' The whole view is drawn once into this form-sized bitmap at load. Paint only copies it,
         ' so the window shows the state at the moment it was opened, and anything beyond the form
         ' size is cut off.
-        b1 = New Bitmap(Me.Width, Me.Height, Me.CreateGraphics)
+        Using g As Graphics = Me.CreateGraphics
+            b1 = New Bitmap(Me.Width, Me.Height, g)
+        End Using
         g1 = Graphics.FromImage(b1)
         ' ShowResults must be set before the form is loaded. An unknown value is only shown in a
         ' message box, and the bitmap stays blank.
@@ -28,7 +30,7 @@ Public Class frmResults
     End Sub
     Public Sub ShowPresetValues()
         Dim i, j As Integer
-        Dim mySolidBrush As New SolidBrush(Color.Black)
+        Dim mySolidBrush As Brush = Brushes.Black
         Dim myfont As Font = Me.Font
         Dim str As String
         For j = 0 To FieldHeight
@@ -46,7 +48,7 @@ Public Class frmResults
     Public Sub ShowCalculatedValues()
         Dim i, j As Integer
         Dim str As String
-        Dim mySolidBrush As New SolidBrush(Color.Black)
+        Dim mySolidBrush As Brush = Brushes.Black
         Dim myfont As Font = Me.Font
         For j = 0 To FieldHeight
             For i = 0 To FieldWidth
@@ -64,8 +66,8 @@ Public Class frmResults
         Dim i, j As Integer
         Dim ii, jj As Integer
         Dim P, Pi, Pj As Point
-        Dim myBrush As New SolidBrush(Color.Black)
-        Dim myPen As New Pen(Color.Black)
+        Dim myBrush As Brush = Brushes.Black
+        Dim myPen As Pen = Pens.Black
         Dim myDirection As Size
         For j = 0 To 18
             For i = 0 To 12
