@@ -175,9 +175,10 @@ Module modMain
     End Function
 
     Private Function GetTextFile(ByVal FileName As String) As String
-        Dim ST As New StreamReader(FileName)
-        Dim Result As String = ST.ReadToEnd.Trim
-        Return Result
+        Using ST As New StreamReader(FileName)
+            Dim Result As String = ST.ReadToEnd.Trim
+            Return Result
+        End Using
     End Function
 
     Private Function RemoveCrLfFromEnd(ByVal StringIn As String) As String
