@@ -54,7 +54,7 @@ Module MyFunctions
         IsTrap = (LinksIn(P.X, P.Y) = LinksEnum.cFull)
     End Function
     ''' <summary>
-    ''' Returns True if all the links of the input place ET
+    ''' Returns True if all the links of the input place
     ''' exist, telling the place is full.
     ''' </summary>
     ''' <param name="LinksIn">LinksIn represents the array that holds the links</param>

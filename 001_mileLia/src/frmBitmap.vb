@@ -14,7 +14,7 @@ Public Class frmBitmap
     Private b1 As Bitmap
     Private g1 As Graphics
 
-    Private Sub frmResults_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmBitmap_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Width and Height include the border, so this is larger than the client area.
         Using g As Graphics = Me.CreateGraphics
@@ -27,7 +27,7 @@ Public Class frmBitmap
 
     End Sub
 
-    Private Sub frmResults_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
+    Private Sub frmBitmap_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
 
         e.Graphics.DrawImage(b1, 0, 0)
 

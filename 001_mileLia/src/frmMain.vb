@@ -1,6 +1,6 @@
 Public Class frmMain
 
-#Region "Constsnts"
+#Region "Constants"
     Const MaxSteps As Integer = 3
     Private BestSteps(MaxSteps) As Size
     Private TimerAction As TimerActions

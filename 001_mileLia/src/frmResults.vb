@@ -53,8 +53,7 @@ Public Class frmResults
         For j = 0 To FieldHeight
             For i = 0 To FieldWidth
                 str = ""
-                ' RightGoal - 2 is column 5, the same column as LeftGoal.
-                If (j = 0 Or j = FieldHeight) And i = RightGoal - 2 Then str += "["
+                If (j = 0 Or j = FieldHeight) And i = LeftGoal Then str += "["
                 str = str + ResValue(i, j).ToString & IIf(Inner_ActivePlace.Equals(New Point(i, j)), "*", "")
                 If (j = 0 Or j = FieldHeight) And i = RightGoal Then str += "]"
                 g1.DrawString(str, myfont, mySolidBrush, 10 + i * 70, 10 + j * 20)
