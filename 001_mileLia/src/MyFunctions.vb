@@ -153,21 +153,21 @@ Module MyFunctions
         ' the eight neighbours match no Case and return 0.
         Select Case bDirection
             Case (DirectionIn.Width = 0 And DirectionIn.Height = -1)
-                DirectionToByte = 1
+                DirectionToByte = LinksEnum.cUp
             Case (DirectionIn.Width = 0 And DirectionIn.Height = 1)
-                DirectionToByte = 2
+                DirectionToByte = LinksEnum.cDown
             Case (DirectionIn.Width = -1 And DirectionIn.Height = 0)
-                DirectionToByte = 4
+                DirectionToByte = LinksEnum.cLeft
             Case (DirectionIn.Width = 1 And DirectionIn.Height = 0)
-                DirectionToByte = 8
+                DirectionToByte = LinksEnum.cRight
             Case (DirectionIn.Width = -1 And DirectionIn.Height = -1)
-                DirectionToByte = 16
+                DirectionToByte = LinksEnum.cUpLeft
             Case (DirectionIn.Width = 1 And DirectionIn.Height = -1)
-                DirectionToByte = 32
+                DirectionToByte = LinksEnum.cUpRight
             Case (DirectionIn.Width = -1 And DirectionIn.Height = 1)
-                DirectionToByte = 64
+                DirectionToByte = LinksEnum.cDownLeft
             Case (DirectionIn.Width = 1 And DirectionIn.Height = 1)
-                DirectionToByte = 128
+                DirectionToByte = LinksEnum.cDownRight
         End Select
     End Function
     ''' <summary>
@@ -181,28 +181,28 @@ Module MyFunctions
         ' Only single-bit values map to a direction. Zero and combined masks such as cUpAll return
         ' Size (0,0).
         Select Case ByteIn
-            Case 1
+            Case LinksEnum.cUp
                 ByteToDirection.Width = 0
                 ByteToDirection.Height = -1
-            Case 2
+            Case LinksEnum.cDown
                 ByteToDirection.Width = 0
                 ByteToDirection.Height = 1
-            Case 4
+            Case LinksEnum.cLeft
                 ByteToDirection.Width = -1
                 ByteToDirection.Height = 0
-            Case 8
+            Case LinksEnum.cRight
                 ByteToDirection.Width = 1
                 ByteToDirection.Height = 0
-            Case 16
+            Case LinksEnum.cUpLeft
                 ByteToDirection.Width = -1
                 ByteToDirection.Height = -1
-            Case 32
+            Case LinksEnum.cUpRight
                 ByteToDirection.Width = 1
                 ByteToDirection.Height = -1
-            Case 64
+            Case LinksEnum.cDownLeft
                 ByteToDirection.Width = -1
                 ByteToDirection.Height = 1
-            Case 128
+            Case LinksEnum.cDownRight
                 ByteToDirection.Width = 1
                 ByteToDirection.Height = 1
         End Select

@@ -23,7 +23,7 @@ Public Class PlaceControl
     End Property
     Private Sub SetInitialColors()
         ' Goal places are the top and bottom rows at columns 5 to 7, LeftGoal to RightGoal.
-        If (Point.Y = 0 Or Point.Y = 18) And (Point.X >= 5 And Point.X <= 7) Then
+        If (Point.Y = 0 Or Point.Y = FieldHeight) And (Point.X >= LeftGoal And Point.X <= RightGoal) Then
             DefaultColor = ColorGoal
         Else
             DefaultColor = ColorPlace

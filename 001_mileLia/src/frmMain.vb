@@ -89,15 +89,15 @@ Public Class frmMain
     Private Sub DrawField()
         pnlField.Left = 20
         pnlField.Top = 40
-        pnlField.Width = 20 * 12 + 9
-        pnlField.Height = 20 * 18 + 9
+        pnlField.Width = dX * FieldWidth + 9
+        pnlField.Height = dY * FieldHeight + 9
         grpScore.Left = pnlField.Left + pnlField.Width + 40
         lblStatus.Left = grpScore.Left
         lblStepsLeft.Left = grpScore.Left
     End Sub
 
     Private Sub SetGoals()
-        lblGoalPC.Width = 20 * 4
+        lblGoalPC.Width = dX * GoalWidth
         lblGoalYOU.Width = lblGoalPC.Width
         lblGoalPC.Left = pnlField.Left + (pnlField.Width - lblGoalPC.Width) / 2
         lblGoalYOU.Left = lblGoalPC.Left
@@ -106,8 +106,8 @@ Public Class frmMain
     End Sub
 
     Private Sub DrawPlaces()
-        For Y As Integer = 0 To 18
-            For X As Integer = 0 To 12
+        For Y As Integer = 0 To FieldHeight
+            For X As Integer = 0 To FieldWidth
                 AddPlace(X, Y)
             Next
         Next
@@ -119,8 +119,8 @@ Public Class frmMain
         With p
             .Name = "Place_" & X & "_" & Y
             .Point = New Point(X, Y)
-            .Left = 20 * X
-            .Top = 20 * Y
+            .Left = dX * X
+            .Top = dY * Y
             .BringToFront()
         End With
 
@@ -133,9 +133,9 @@ Public Class frmMain
 
 
         ' The markings sit on the centres of row 9 and column 6: 20*18\2+3 = 183 and 20*6+3 = 123.
-        Me.gr.DrawLine(p, 0, 20 * 18 \ 2 + 3, 240, 20 * 18 \ 2 + 3)
+        Me.gr.DrawLine(p, 0, dY * FieldHeight \ 2 + halfPlaceSize, dX * FieldWidth, dY * FieldHeight \ 2 + halfPlaceSize)
         Me.gr.DrawEllipse(p, 115, 175, 16, 16)
-        Me.gr.DrawEllipse(p, 20 * 12 \ 2 + 3 - 25, 20 * 18 \ 2 + 3 - 25, 50, 50)
+        Me.gr.DrawEllipse(p, dX * FieldWidth \ 2 + halfPlaceSize - 25, dY * FieldHeight \ 2 + halfPlaceSize - 25, 50, 50)
 
         p.Dispose()
 		Using g As Graphics = pnlField.CreateGraphics
@@ -185,8 +185,8 @@ Public Class frmMain
 	End Sub
 
 	Private Sub mnuSetColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSetColor.Click
-		For Y As Integer = 0 To 18
-			For X As Integer = 0 To 12
+		For Y As Integer = 0 To FieldHeight
+			For X As Integer = 0 To FieldWidth
 				Place(X, Y).SetColor()
 			Next
 		Next
@@ -226,28 +226,28 @@ Public Class frmMain
 		' Right 8, Home 16, PageUp 32, End 64, PageDown 128.
 		Select Case KeyCode
 			Case System.Windows.Forms.Keys.Left, System.Windows.Forms.Keys.D4, System.Windows.Forms.Keys.NumPad4
-				Steps = CByte(4)
+				Steps = LinksEnum.cLeft
 
 			Case System.Windows.Forms.Keys.Right, System.Windows.Forms.Keys.D6, System.Windows.Forms.Keys.NumPad6
-				Steps = CByte(8)
+				Steps = LinksEnum.cRight
 
 			Case System.Windows.Forms.Keys.Up, System.Windows.Forms.Keys.D8, System.Windows.Forms.Keys.NumPad8
-				Steps = CByte(1)
+				Steps = LinksEnum.cUp
 
 			Case System.Windows.Forms.Keys.Down, System.Windows.Forms.Keys.D2, System.Windows.Forms.Keys.NumPad2
-				Steps = CByte(2)
+				Steps = LinksEnum.cDown
 
 			Case System.Windows.Forms.Keys.Home, System.Windows.Forms.Keys.D7, System.Windows.Forms.Keys.NumPad7
-				Steps = CByte(16)
+				Steps = LinksEnum.cUpLeft
 
 			Case System.Windows.Forms.Keys.PageDown, System.Windows.Forms.Keys.D3, System.Windows.Forms.Keys.NumPad3
-				Steps = CByte(128)
+				Steps = LinksEnum.cDownRight
 
 			Case System.Windows.Forms.Keys.PageUp, System.Windows.Forms.Keys.D9, System.Windows.Forms.Keys.NumPad9
-				Steps = CByte(32)
+				Steps = LinksEnum.cUpRight
 
 			Case System.Windows.Forms.Keys.End, System.Windows.Forms.Keys.D1, System.Windows.Forms.Keys.NumPad1
-				Steps = CByte(64)
+				Steps = LinksEnum.cDownLeft
 
 			Case System.Windows.Forms.Keys.Space, System.Windows.Forms.Keys.D5, System.Windows.Forms.Keys.NumPad5
                 ' Steps in the only free direction. Not gives the free bits, and their base-2 log
@@ -293,7 +293,7 @@ Public Class frmMain
 	Private Function AllowPlayerMove() As Boolean
 
 		If WhosTurn <> Turns.PlayersTurn Then Return False
-		If StepNumber >= 3 Then Return False
+		If StepNumber >= MaxSteps Then Return False
 		If tmrMoveBall.Enabled Then Return False
 		If tmrDelay.Enabled Then Return False
 
@@ -308,10 +308,10 @@ Public Class frmMain
 	Private Sub DrawLine(ByVal P1 As Point, ByVal P2 As Point)
 
 		Dim x1, y1, x2, y2 As Integer
-		x1 = P1.X * 20 + 3
-		y1 = P1.Y * 20 + 3
-		x2 = P2.X * 20 + 3
-		y2 = P2.Y * 20 + 3
+		x1 = P1.X * dX + halfPlaceSize
+		y1 = P1.Y * dY + halfPlaceSize
+		x2 = P2.X * dX + halfPlaceSize
+		y2 = P2.Y * dY + halfPlaceSize
 
 		gr.DrawLine(Pens.White, x1, y1, x2, y2)
 		Using g As Graphics = pnlField.CreateGraphics
@@ -342,8 +342,8 @@ Public Class frmMain
 		Dim S As Size
 		Dim PointTestIn As Point
 		GameOver = False
-		For K = 0 To 18
-			For I = 0 To 12
+		For K = 0 To FieldHeight
+			For I = 0 To FieldWidth
 				If I <> 0 Or K <> 0 Then
 					For J = -1 To 1 Step 2
 						For N As Integer = -1 To 1 Step 2
@@ -489,7 +489,7 @@ Public Class frmMain
 		' A trapped ball still uses up the step. After the third step the turn passes after one
 		' 500 ms tmrDelay interval.
 		StepNumber = StepNumber + 1
-		If StepNumber >= 3 Then
+		If StepNumber >= MaxSteps Then
 			TimerAction = TimerActions.GiveTurnToPC
 			tmrDelay.Start()
 		End If
@@ -503,26 +503,26 @@ Public Class frmMain
 	''' </summary>
 	Sub SetBorderLinks()
 
-		For I As Integer = 0 To 12
-			Links(I, 0) = Links(I, 0) Or CByte(1 Or 16 Or 32)
-			Links(I, 18) = Links(I, 18) Or CByte(2 Or 64 Or 128)
+		For I As Integer = 0 To FieldWidth
+			Links(I, 0) = Links(I, 0) Or LinksEnum.cUpAll
+			Links(I, FieldHeight) = Links(I, FieldHeight) Or LinksEnum.cDownAll
 		Next
 
-		For I As Integer = 0 To 18
-			Links(0, I) = Links(0, I) Or CByte(4 Or 16 Or 64)
-			Links(12, I) = Links(12, I) Or CByte(8 Or 32 Or 128)
+		For I As Integer = 0 To FieldHeight
+			Links(0, I) = Links(0, I) Or LinksEnum.cLeftAll
+			Links(FieldWidth, I) = Links(FieldWidth, I) Or LinksEnum.cRightAll
 		Next
 
 		' Along the goal mouth the sideways bits are set too, so no line runs along the goal line.
 		' The loop below covers only X=6.
-		Links(5, 0) = Links(5, 0) Or CByte(8)
-		Links(7, 0) = Links(7, 0) Or CByte(4)
-		Links(5, 18) = Links(5, 18) Or CByte(8)
-		Links(7, 18) = Links(7, 18) Or CByte(4)
+		Links(LeftGoal, 0) = Links(LeftGoal, 0) Or LinksEnum.cRight
+		Links(RightGoal, 0) = Links(RightGoal, 0) Or LinksEnum.cLeft
+		Links(LeftGoal, FieldHeight) = Links(LeftGoal, FieldHeight) Or LinksEnum.cRight
+		Links(RightGoal, FieldHeight) = Links(RightGoal, FieldHeight) Or LinksEnum.cLeft
 
-		For X As Integer = 6 To 12 - 6
-			Links(X, 0) = Links(X, 0) Or CByte(4 Or 8)
-			Links(X, 18) = Links(X, 18) Or CByte(4 Or 8)
+		For X As Integer = FieldWidthHalf To FieldWidth - FieldWidthHalf
+			Links(X, 0) = Links(X, 0) Or LinksEnum.cHoriz
+			Links(X, FieldHeight) = Links(X, FieldHeight) Or LinksEnum.cHoriz
 		Next
 
 	End Sub
@@ -537,7 +537,7 @@ Public Class frmMain
 	''' once.
 	''' </summary>
 	Private Sub AnalyzePCStep(ByVal LastStep As Integer, ByRef LinksIn As System.Array, ByRef BestStepsIn As System.Array, ByVal P As Point, ByRef GameOver As Boolean)
-		If LastStep >= 3 Then Debugger.Break()
+		If LastStep >= MaxSteps Then Debugger.Break()
 
 		Dim NStepTemp As Integer = LastStep + 1
 		Dim Randomizer As Integer = 1
@@ -564,7 +564,7 @@ Public Class frmMain
 
 						' Each candidate step works on its own copy of the links, so sibling
 						' branches never see each other's lines.
-						Dim LinksAfterStep(,) As Byte = New Byte(12, 18) {}
+						Dim LinksAfterStep(,) As Byte = New Byte(FieldWidth, FieldHeight) {}
 						System.Array.Copy(LinksIn, LinksAfterStep, LinksIn.Length)
 
 						SetLinks(LinksAfterStep, P, PTo)
@@ -590,11 +590,11 @@ Public Class frmMain
 						End If
 
 						Select Case NStepTemp
-							Case 3
+							Case MaxSteps
 								CompareResults(Res, BestStepsIn)
-							Case Is < 3
+							Case Is < MaxSteps
 								ContinueLooping(NStepTemp, LinksAfterStep, BestStepsIn, PTo)
-							Case Is > 3
+							Case Is > MaxSteps
 								Debugger.Break()
 							Case Else
 								Debugger.Break()
@@ -615,11 +615,11 @@ SetValue:
 
 	Private Sub AnalyzePCStepFirst(ByVal P As Point)
 
-		Dim LinksTemp(,) As Byte = New Byte(12, 18) {}
+		Dim LinksTemp(,) As Byte = New Byte(FieldWidth, FieldHeight) {}
 		System.Array.Copy(Links, LinksTemp, Links.Length)
 		' This local array shadows the BestSteps field; the field is filled only through
 		' SetBestResult.
-		Dim BestSteps(3) As Size
+		Dim BestSteps(MaxSteps) As Size
 		AnalyzePCStep(0, LinksTemp, BestSteps, P, False)
 
 	End Sub
@@ -691,7 +691,7 @@ SetValue:
 	''' </summary>
 	Public Sub ContinueLooping(ByVal LastStep As Integer, ByRef LinksIn As System.Array, ByRef BestStepsIn As System.Array, ByVal P As Point)
 
-		Dim MyBestSteps(3) As Size
+		Dim MyBestSteps(MaxSteps) As Size
 
 		System.Array.Copy(BestStepsIn, MyBestSteps, BestStepsIn.Length)
 
@@ -782,7 +782,7 @@ SetValue:
 
 		Dim res As Boolean
 		res = True
-		For X As Integer = 5 To 7
+		For X As Integer = LeftGoal To RightGoal
 			If IsFull(Links, New Point(X, 0)) = False Then
 				res = False
 				Exit For
@@ -795,8 +795,8 @@ SetValue:
 	Function IsPlayerGoalBlocked() As Boolean
 		Dim res As Boolean
 		res = True
-		For X As Integer = 5 To 7
-			If IsFull(Links, New Point(X, 18)) = False Then
+		For X As Integer = LeftGoal To RightGoal
+			If IsFull(Links, New Point(X, FieldHeight)) = False Then
 				res = False
 				Exit For
 			End If
@@ -824,8 +824,8 @@ SetValue:
     ''' </summary>
     Private Function FindPositionAfterGoal(ByVal PointIn As Point, ByVal GoalWhom As Goals, ByRef GameOver As Boolean) As Point
         For N As Integer = -1 To 1 Step 2
-            For J As Integer = 0 To 18
-                For I As Integer = 0 To 12
+            For J As Integer = 0 To FieldHeight
+                For I As Integer = 0 To FieldWidth
                     If I <> 0 Or J <> 0 Then
                         For K As Integer = -1 To 1 Step 2
                             Dim r As Integer = CInt(IIf(GoalWhom = Goals.GoalToPC, -1, 1))
@@ -853,9 +853,9 @@ SetValue:
     Function CheckGoalSilent(ByVal P As Point) As Goals
         Dim G As Goals = Goals.NoGoal
 
-		If P.Y = 0 AndAlso P.X >= 5 And P.X <= 7 Then
+		If P.Y = 0 AndAlso P.X >= LeftGoal And P.X <= RightGoal Then
 			G = Goals.GoalToPC
-		ElseIf P.Y = 18 AndAlso P.X >= 5 And P.X <= 7 Then
+		ElseIf P.Y = FieldHeight AndAlso P.X >= LeftGoal And P.X <= RightGoal Then
 			G = Goals.GoalToPlayer
 		End If
 
@@ -895,10 +895,10 @@ SetValue:
 	''' </summary>
 	Function GetResX(ByVal XNew As Integer) As Integer
 		Select Case XNew
-			Case Is < 5
-				Return CInt(5 - XNew)
-			Case Is > 7
-				Return CInt(XNew - 7)
+			Case Is < LeftGoal
+				Return CInt(LeftGoal - XNew)
+			Case Is > RightGoal
+				Return CInt(XNew - RightGoal)
 			Case Else
 				Return 0
 		End Select
@@ -943,7 +943,7 @@ SetValue:
 		Set(ByVal Value As Integer)
 			Inner_StepNumber = Value
 			lblStepsLeft.Text = "Steps Left: " & StepsLeft.ToString()
-			If Inner_StepNumber = 3 Then lblStatus.Text = ""
+			If Inner_StepNumber = MaxSteps Then lblStatus.Text = ""
 		End Set
 	End Property
 
@@ -962,10 +962,10 @@ SetValue:
 	''' goal.
 	''' </summary>
 	Private Sub SetPlaceValues()
-		For Y As Integer = 0 To 18
-			For X As Integer = 0 To 12
-				If Y <= 9 Then
-					PlaceValueStr(X, Y) = Math.Max(GetResX(X), Y).ToString("00") & "f" & (18 - Math.Max(GetResX(X), 18 - Y)).ToString("00")
+		For Y As Integer = 0 To FieldHeight
+			For X As Integer = 0 To FieldWidth
+				If Y <= FieldHeightHalf Then
+					PlaceValueStr(X, Y) = Math.Max(GetResX(X), Y).ToString("00") & "f" & (FieldHeight - Math.Max(GetResX(X), FieldHeight - Y)).ToString("00")
                     ' In rows 0 to 5 the third group rewards being farther from the goal-mouth
                     ' columns; in all other rows it rewards being closer.
                     If Y <= 5 Then
@@ -975,7 +975,7 @@ SetValue:
                     End If
                     PlaceValueStr(X, Y) = PlaceValueStr(X, Y) & "s"
                 Else
-					PlaceValueStr(X, Y) = (18 - Math.Max(GetResX(X), 18 - Y)).ToString("00") & "f" & Math.Max(GetResX(X), Y).ToString("00") & (5 - GetResX(X)).ToString("00") & "s"
+					PlaceValueStr(X, Y) = (FieldHeight - Math.Max(GetResX(X), FieldHeight - Y)).ToString("00") & "f" & Math.Max(GetResX(X), Y).ToString("00") & (5 - GetResX(X)).ToString("00") & "s"
 				End If
                 PlaceValue(X, Y) = CInt(Replace(Replace(PlaceValueStr(X, Y), "f", "0"), "s", "0"))
             Next
@@ -999,7 +999,7 @@ SetValue:
 
             Case TimerActions.DrawPCStep
 
-                If StepNumber = 3 Then
+                If StepNumber = MaxSteps Then
 
                     TimerAction = TimerActions.GiveTurnToPlayer
                     Exit Sub
@@ -1020,7 +1020,7 @@ SetValue:
                 ' timer. Leaving here keeps the next line from overwriting that with
                 ' GiveTurnToPlayer.
                 If TimerAction <> TimerActions.DrawPCStep Then Exit Sub
-                If StepNumber >= 3 Then TimerAction = TimerActions.GiveTurnToPlayer
+                If StepNumber >= MaxSteps Then TimerAction = TimerActions.GiveTurnToPlayer
                 Exit Sub
             Case TimerActions.GiveTurnToPC
 
@@ -1032,7 +1032,7 @@ SetValue:
                 ' ResValue is renewed so it holds this turn's values only.
                 NoResultYet = True
 
-                ResValue = New Integer(12, 18) {}
+                ResValue = New Integer(FieldWidth, FieldHeight) {}
 
                 AnalyzePCStepFirst(ActivePlace)
 
@@ -1122,9 +1122,9 @@ SetValue:
 
         ' A click counts only within 8 pixels right of and below a grid point, with points every
         ' 20 pixels; integer division picks that point.
-        If e.X Mod 20 < 8 AndAlso e.Y Mod 20 < 8 Then
+        If e.X Mod dX < 8 AndAlso e.Y Mod dY < 8 Then
 
-            DrawPlayersStep(New Point(e.X \ 20, e.Y \ 20))
+            DrawPlayersStep(New Point(e.X \ dX, e.Y \ dY))
 
         End If
 
@@ -1141,18 +1141,18 @@ SetValue:
 
 		Dim s As Size = SubtractPoints(P2, P1)
 		If s.Height = 0 Then
-            MovingStep.Width = CSng(Math.Sign(s.Width) * 4)
+            MovingStep.Width = CSng(Math.Sign(s.Width) * MovingBallStepLength)
 			MovingStep.Height = 0
 		ElseIf s.Width = 0 Then
 			MovingStep.Width = 0
-            MovingStep.Height = CSng(Math.Sign(s.Height) * 4)
+            MovingStep.Height = CSng(Math.Sign(s.Height) * MovingBallStepLength)
 		Else
 			' Splits the 4-pixel speed along the direction. For s=(3,4), r=0.75,
 			' Width=sqrt(16*0.5625/1.5625)=2.4 and Height=2.4/0.75=3.2, giving length 4. Dividing
 			' by r also carries the sign into Height.
 			Dim r As Single
             r = s.Width / s.Height
-            MovingStep.Width = CSng(Math.Sign(s.Width) * Math.Sqrt(16 * (r ^ 2) / (r ^ 2 + 1)))
+            MovingStep.Width = CSng(Math.Sign(s.Width) * Math.Sqrt(MovingBallStepLength ^ 2 * (r ^ 2) / (r ^ 2 + 1)))
             MovingStep.Height = CSng(MovingStep.Width / r)
 		End If
 
@@ -1218,8 +1218,8 @@ SetValue:
 
 		Randomize()
 
-		For Y As Integer = 0 To 18
-			For X As Integer = 0 To 12
+		For Y As Integer = 0 To FieldHeight
+			For X As Integer = 0 To FieldWidth
 				P1.X = X
 				P1.Y = Y
 				For I = -1 To 1
@@ -1237,8 +1237,8 @@ SetValue:
 			Next
 		Next
 
-		For Y As Integer = 0 To 18
-			For X As Integer = 0 To 12
+		For Y As Integer = 0 To FieldHeight
+			For X As Integer = 0 To FieldWidth
 				Place(X, Y).SetColor()
 			Next
 		Next
@@ -1289,7 +1289,7 @@ SetValue:
 		lblStatus.Text = ""
 		WhosTurn = Turns.PCsTurn
 		NoResultYet = True
-        ResValue = New Integer(12, 18) {}
+        ResValue = New Integer(FieldWidth, FieldHeight) {}
         AnalyzePCStepFirst(ActivePlace)
         TimerAction = TimerActions.DrawPCStep
         tmrDelay.Start()
@@ -1309,8 +1309,8 @@ SetValue:
 		tmrDelay.Stop()
 		lblStatus.Text = ""
 		Array.Clear(Links, 0, Links.Length)
-		For Y As Integer = 0 To 18
-			For X As Integer = 0 To 12
+		For Y As Integer = 0 To FieldHeight
+			For X As Integer = 0 To FieldWidth
 				Place(X, Y).SetColor()
 			Next
 		Next

@@ -68,8 +68,8 @@ Public Class frmResults
         Dim myBrush As Brush = Brushes.Black
         Dim myPen As Pen = Pens.Black
         Dim myDirection As Size
-        For j = 0 To 18
-            For i = 0 To 12
+        For j = 0 To FieldHeight
+            For i = 0 To FieldWidth
                 ' Places are 24 px apart with a 24 px margin. Place (1,2) is centred at (48,72),
                 ' and its square starts at (45,69).
                 g1.FillRectangle(myBrush, 24 + i * 24 - halfPlaceSize, 24 + j * 24 - halfPlaceSize, placeSize, placeSize)
