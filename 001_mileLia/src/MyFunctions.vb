@@ -148,10 +148,9 @@ Module MyFunctions
     ''' This is done to make byte operations available on links.</remarks>
     Public Function DirectionToByte(ByVal DirectionIn As Size) As Byte
         DirectionToByte = 0
-        Dim bDirection As Boolean = True
         ' Select Case True: the first Case whose condition is True sets the bit. Offsets outside
         ' the eight neighbours match no Case and return 0.
-        Select Case bDirection
+        Select Case True
             Case (DirectionIn.Width = 0 And DirectionIn.Height = -1)
                 DirectionToByte = LinksEnum.cUp
             Case (DirectionIn.Width = 0 And DirectionIn.Height = 1)

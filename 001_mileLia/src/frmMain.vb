@@ -217,7 +217,7 @@ Public Class frmMain
 		Dim ByteStep As Byte
 		Dim OkKey As Boolean
 		Dim Steps As Byte
-		Steps = CByte(0)
+		Steps = 0
 
 		OkKey = True
 
@@ -253,8 +253,8 @@ Public Class frmMain
                 ' Steps in the only free direction. Not gives the free bits, and their base-2 log
                 ' is whole only when exactly one bit is set. With no free bit the log is negative
                 ' infinity, Mod gives NaN, the test fails and it beeps.
-                ByteStep = CByte(Not Links(ActivePlace.X, ActivePlace.Y))
-                If Math.Log(CDbl(ByteStep), 2) Mod 1 = 0 Then
+                ByteStep = Not Links(ActivePlace.X, ActivePlace.Y)
+                If Math.Log(ByteStep, 2) Mod 1 = 0 Then
                     Steps = ByteStep
                 Else
                     Beep()
@@ -882,7 +882,7 @@ SetValue:
 	End Sub
 
 	Private Sub CopyResult(ByRef ResultTo As Result, ByRef ResultFrom As Result)
-		ResultTo.Goal = CType(0 + ResultFrom.Goal, Goals)
+		ResultTo.Goal = ResultFrom.Goal
 		ResultTo.Value = ResultFrom.Value
 	End Sub
 
@@ -896,9 +896,9 @@ SetValue:
 	Function GetResX(ByVal XNew As Integer) As Integer
 		Select Case XNew
 			Case Is < LeftGoal
-				Return CInt(LeftGoal - XNew)
+				Return LeftGoal - XNew
 			Case Is > RightGoal
-				Return CInt(XNew - RightGoal)
+				Return XNew - RightGoal
 			Case Else
 				Return 0
 		End Select
@@ -1100,9 +1100,9 @@ SetValue:
 
             If lblStatus.Text = "" Then
                 If Inner_WhosTurn = Turns.PCsTurn Then
-                    lblStatus.Text = ("PC's Turn")
+                    lblStatus.Text = "PC's Turn"
                 Else
-                    lblStatus.Text = ("Your Turn")
+                    lblStatus.Text = "Your Turn"
                 End If
             End If
 
@@ -1153,7 +1153,7 @@ SetValue:
 			Dim r As Single
             r = s.Width / s.Height
             MovingStep.Width = CSng(Math.Sign(s.Width) * Math.Sqrt(MovingBallStepLength ^ 2 * (r ^ 2) / (r ^ 2 + 1)))
-            MovingStep.Height = CSng(MovingStep.Width / r)
+            MovingStep.Height = MovingStep.Width / r
 		End If
 
 		MovingPlaceLocationFrom = Place(P1).Location
@@ -1326,8 +1326,8 @@ SetValue:
 
 		btnPCFirst.Show()
 
-		lblScorePlayer.Text = CStr(0)
-		lblScorePC.Text = CStr(0)
+		lblScorePlayer.Text = "0"
+		lblScorePC.Text = "0"
 
 	End Sub
 

@@ -176,8 +176,7 @@ Module modMain
 
     Private Function GetTextFile(ByVal FileName As String) As String
         Using ST As New StreamReader(FileName)
-            Dim Result As String = ST.ReadToEnd.Trim
-            Return Result
+            Return ST.ReadToEnd.Trim
         End Using
     End Function
 
@@ -214,7 +213,7 @@ Module modMain
                 If UpdateFolder > "" Then
                     If Not UpdatesIncludedArray.Contains(UpdateFolder) Then
                         SetProgress("Checking update " & UpdateFolder & "...")
-                        Dim IsInstalled As String = CBool(GetSetting(RegistryApplication, RegistrySection, UpdateFolder, False))
+                        Dim IsInstalled As Boolean = CBool(GetSetting(RegistryApplication, RegistrySection, UpdateFolder, False))
                         If IsInstalled Then
                             SetProgress("Update " & UpdateFolder & " already installed.")
                         Else
